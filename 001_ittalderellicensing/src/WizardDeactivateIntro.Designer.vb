@@ -1,0 +1,65 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class WizardDeactivateIntro
+    Inherits WizardBase
+
+    'Form esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Richiesto da Progettazione Windows Form
+    Private components As System.ComponentModel.IContainer
+
+    'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
+    'Può essere modificata in Progettazione Windows Form.  
+    'Non modificarla nell'editor del codice.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(WizardDeactivateIntro))
+        Me.ImageButtonClose = New ImageButton()
+        Me.ImageButton1 = New ImageButton()
+        Me.SuspendLayout()
+        '
+        'ImageButtonClose
+        '
+        Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
+        Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
+        Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
+        Me.ImageButtonClose.Name = "ImageButtonClose"
+        Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
+        Me.ImageButtonClose.TabIndex = 55
+        '
+        'ImageButton1
+        '
+        Me.ImageButton1.BackColor = System.Drawing.Color.Transparent
+        Me.ImageButton1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
+        Me.ImageButton1.inamgeName = "P_DISATTIVA"
+        Me.ImageButton1.Location = New System.Drawing.Point(192, 305)
+        Me.ImageButton1.Name = "ImageButton1"
+        Me.ImageButton1.Size = New System.Drawing.Size(347, 71)
+        Me.ImageButton1.TabIndex = 56
+        '
+        'WizardDeactivateIntro
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(8.0!, 16.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.BackgroundImage = Global.it.talderel.licensing.My.Resources.Resources.SFONDO_DISATTIVAZIONE
+        Me.Controls.Add(Me.ImageButton1)
+        Me.Controls.Add(Me.ImageButtonClose)
+        Me.Name = "WizardDeactivateIntro"
+        Me.Size = New System.Drawing.Size(580, 451)
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents ImageButtonClose As ImageButton
+    Friend WithEvents ImageButton1 As ImageButton
+End Class
