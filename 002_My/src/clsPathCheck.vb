@@ -56,8 +56,11 @@ Public Class clsPathCheck
             checkFileinPath(path1 & "\" & getDirNameWithoutPath(dirStr), path2 & "\" & getDirNameWithoutPath(dirStr))
 
             If Not System.IO.Directory.Exists(path2 & "\" & getDirNameWithoutPath(dirStr)) Then
-                _xmlWriter.createNode(clsXMLwriter.eTipoNodo.folderdelpath, dirStr.Replace(_base1, String.Empty).Replace(_base2, String.Empty).TrimStart("\"), String.Empty, 0)
-                RaiseEvent writelog("DELETE DIR  -> " & dirStr.Replace(_base1, String.Empty).Replace(_base2, String.Empty).TrimStart("\"))
+                ' Built like the file entries, from path1, so that the root is stripped whatever
+                ' separator GetDirectories joins with.
+                Dim nodeDir As String = path1 & "\" & getDirNameWithoutPath(dirStr)
+                _xmlWriter.createNode(clsXMLwriter.eTipoNodo.folderdelpath, nodeDir.Replace(_base1, String.Empty).Replace(_base2, String.Empty).TrimStart("\"), String.Empty, 0)
+                RaiseEvent writelog("DELETE DIR  -> " & nodeDir.Replace(_base1, String.Empty).Replace(_base2, String.Empty).TrimStart("\"))
             Else
                 checkDirInPath(path1 & "\" & getDirNameWithoutPath(dirStr), path2 & "\" & getDirNameWithoutPath(dirStr))
             End If

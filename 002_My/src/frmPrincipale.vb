@@ -192,7 +192,7 @@ Public Class frmPrincipale
             End Try
         Else
             Select Case type
-                Case eEventType.GET_LICENSE_CODE
+                Case eEventType.SHOW_LICENSE
                     '
                     'salta direttamente alla schermata di richiesta seriale
                     _sequence.iNextTarget = _sequence.getPanelIndex("frm_license_screen")
@@ -213,7 +213,7 @@ Public Class frmPrincipale
                         Application.DoEvents()
                         Threading.Thread.Sleep(500)
                     End While
-                Case eEventType.ASK_REPAIR_UPDATE
+                Case eEventType.REQ_VERSION
                     '
                     'estrae dai dati e costruisce un pannello con le opzione che sono
                     Dim lOpt As New List(Of frm_choose_screen.optionItem)
@@ -223,11 +223,11 @@ Public Class frmPrincipale
                     lOpt.Add(New frm_choose_screen.optionItem("Ripara la versione corrente: " + args(0).ToString, eResponse.REPAIR))
 
                     If args(1) IsNot Nothing Then
-                        lOpt.Add(New frm_choose_screen.optionItem("Aggiorna alla versione " + args(1).ToString, eResponse.UPGRADE))
+                        lOpt.Add(New frm_choose_screen.optionItem("Aggiorna alla versione " + args(1).ToString, eResponse.UPDATE))
                     End If
 
                     If args(2) IsNot Nothing Then
-                        lOpt.Add(New frm_choose_screen.optionItem("Aggiorna alla versione " + args(2).ToString + " (richiede codice di licenza)", eResponse.UPGRADE2))
+                        lOpt.Add(New frm_choose_screen.optionItem("Aggiorna alla versione " + args(2).ToString + " (richiede codice di licenza)", eResponse.UPGRADE))
                     End If
 
 
@@ -255,17 +255,17 @@ Public Class frmPrincipale
 
                     ' Hands the choice to the workflow manager before Invoke releases the worker.
                     clsWorkflowManager.getInstance.userResponse = _response
-                Case eEventType.HIDE
+                Case eEventType.UI_LOCK
                     Me.Enabled = False
-                Case eEventType.SHOW
+                Case eEventType.UI_UNLOCK
                     Me.Enabled = True
                     Me.Show()
                     Me.BringToFront()
-                Case eEventType.END_WORK
+                Case eEventType.ERROR
                     'visualizzazione sull'ultimo pannello accessibile
                     CType(_sequence.current_panel, frm_Base_form).reset()
                     CType(_sequence.current_panel, frm_Base_form).updateUI(type, args)
-                Case eEventType.WORKFLOW_END
+                Case eEventType.END
                     '
                     'aggiorna il messaggio con lo stato di errore o meno
                     _sequence.iNextTarget = _sequence.getPanelIndex("frm_end_screen")

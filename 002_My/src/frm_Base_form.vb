@@ -68,4 +68,13 @@ Public Class frm_Base_form
     Public Overridable Sub reset()
 
     End Sub
+
+    ''' <summary>
+    ''' A page shown inside frmPrincipale keeps the location it is given: Mono would otherwise apply
+    ''' the designer's StartPosition to an embedded form too and move it to the screen centre.
+    ''' </summary>
+    Protected Overrides Sub OnLoad(ByVal e As EventArgs)
+        If Not TopLevel Then StartPosition = FormStartPosition.Manual
+        MyBase.OnLoad(e)
+    End Sub
 End Class

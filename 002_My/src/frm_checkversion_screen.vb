@@ -23,13 +23,13 @@ Public Class frm_checkversion_screen
 
     Public Overrides Sub updateUI(type As clsWorkflowManager.eEventType, args As Object)
         Select Case type
-            Case clsWorkflowManager.eEventType.StartProcessing
+            Case clsWorkflowManager.eEventType.START_GENERIC_PROGRESS
                 Me.enable_nextButton = False
                 Me.enable_previuosButton = False
 
                 _tmr.Interval = 100
                 _tmr.Start()
-            Case clsWorkflowManager.eEventType.EndProcessing
+            Case clsWorkflowManager.eEventType.END_GENERIC_PROGRESS
                 _tmr.Stop()
                 Me.MyProgressBar1.Value = 0
         End Select

@@ -65,7 +65,7 @@ Public Class frm_work_screen
     Overrides Sub updateUI(ByVal type As clsWorkflowManager.eEventType, ByVal args As Object)
 
         Select Case type
-            Case clsWorkflowManager.eEventType.EVT_FASE
+            Case clsWorkflowManager.eEventType.START_OP
                 Select Case args
                     Case clsWorkflowManager.eStato.DELLISTDOWNLOAD
                         fase(0)
@@ -84,7 +84,7 @@ Public Class frm_work_screen
                             fase(3)
                         End If
                 End Select
-            Case clsWorkflowManager.eEventType.EVT_feedback_NewElement
+            Case clsWorkflowManager.eEventType.SIGN_REPORT
                 Dim list As String() = New String(1) {}
                 list(0) = CStr(args)
                 list(1) = String.Empty
@@ -108,7 +108,7 @@ Public Class frm_work_screen
                         Me.MyListView1.Columns.Item(1).Width = Me._lastColumnWidth - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth - 1
                     End If
 
-                    For Each it In Me._lbuffer
+                    For Each it As ListViewItem In Me._lbuffer
                         Me.MyListView1.Items.Add(it)
                         Me._iRow = Me._iRow + 1
                     Next
@@ -120,9 +120,9 @@ Public Class frm_work_screen
                     Me._lbuffer.Clear()
                 End If
 
-            Case clsWorkflowManager.eEventType.EVT_MAIN_PROGRESSBAR
+            Case clsWorkflowManager.eEventType.SIGN_PROGRESS
                 Me.MyProgressBar1.Value = CInt(args)
-            Case clsWorkflowManager.eEventType.EVT_feedback_completed
+            Case clsWorkflowManager.eEventType.SIGN_FINISHED
                 If Me._lbuffer.Count > 0 Then
                     'flush buffer
                     Me.MyListView1.BeginUpdate()
@@ -132,7 +132,7 @@ Public Class frm_work_screen
                         Me.MyListView1.Columns.Item(1).Width = Me._lastColumnWidth - System.Windows.Forms.SystemInformation.VerticalScrollBarWidth - 1
                     End If
 
-                    For Each it In Me._lbuffer
+                    For Each it As ListViewItem In Me._lbuffer
                         Me.MyListView1.Items.Add(it)
                         Me._iRow = Me._iRow + 1
                     Next
@@ -148,7 +148,7 @@ Public Class frm_work_screen
                     Me.MyListView1.Update()
                 End If
 
-            Case clsWorkflowManager.eEventType.EVT_feedback_indeterminate_prog
+            Case clsWorkflowManager.eEventType.DOWN_PROGRESS
 
                 ' args holds the row index, or -1 for the main bar, then the bar value, then the
                 ' bytes downloaded so far.
@@ -182,7 +182,7 @@ Public Class frm_work_screen
                     ' "1.500".
                     CType(Controls.Find("lbl_fase_2_size", True)(0), Label).Text = s_num.Substring(0, s_num.Length - 3) + " di " + s_den.Substring(0, s_den.Length - 3) + " KB"
                 End If
-            Case clsWorkflowManager.eEventType.EVT_feedback_percentage
+            Case clsWorkflowManager.eEventType.DOWN_FINISHED
                 Me.MyListView1.BeginUpdate()
                 If CInt(args) > 0 Then
                     ' args is the row now starting, so the row before it has finished: its
@@ -201,7 +201,7 @@ Public Class frm_work_screen
                 Me.addProgressBar(CInt(args))
                 Me.MyListView1.TopItem = Me.MyListView1.Items.Item(CInt(args) - 1)
                 Me.MyListView1.EndUpdate()
-            Case clsWorkflowManager.eEventType.EVT_feedback_MainProgressBar
+            Case clsWorkflowManager.eEventType.INSTALL_PROGRESS
                 If (mCheck.lFile.Count - 1) > 0 Then
                     Dim val As Integer
                     val = (CInt(args) / (mCheck.lFile.Count - 1)) * 100
@@ -218,11 +218,11 @@ Public Class frm_work_screen
                     Me.MyListView1.TopItem = Me.MyListView1.Items.Item(CInt(args) - 1)
                 End If
                 Me.MyListView1.EndUpdate()
-            Case clsWorkflowManager.eEventType.EVT_StopTimer
+            Case clsWorkflowManager.eEventType.ERROR
                 fase(-1)
                 Me.MyProgressBar1.Value = 100
                 Me.MyListView1.Items.Clear()
-            Case clsWorkflowManager.eEventType.EVT_ResetWorkScreen
+            Case clsWorkflowManager.eEventType.CLEARALL
                 Me.MyListView1.Items.Clear()
                 Me._lbuffer.Clear()
                 ' _iRow must restart with the list, because EnsureVisible uses it as the index of
