@@ -1,0 +1,156 @@
+Imports System.Reflection
+Imports it.talderel.licensing
+
+''' <summary>
+''' The licensing rules and wizards, as the App and the example start use them. No valid serial or
+''' activation code is ever made here.
+''' </summary>
+Public Class LicensingTests
+    Private Const KEY As String = "TESTKEY1"
+
+    ''' <summary>A manager for a product that has no licence file.</summary>
+    Private Function unlicensed(ByVal productId As String, Optional ByVal serverUrl As String = "") As LicenseManager
+        Dim lm As New LicenseManager(productId, KEY, False, serverUrl)
+        IO.File.Delete(IO.Path.Combine(lm.folder, productId & "_0"))
+        Return lm
+    End Function
+
+    Private Sub click(ByVal button As Control)
+        button.GetType().GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(button, {EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub checkSerialRejectsWrongLengthChecksumAndProduct()
+        Dim lm As LicenseManager = unlicensed("TS1")
+        Dim body As String = "TS1ABCDEFGHIJK"
+        Dim wrongCheck As String = If(Utils.base36CheckSum(body) = "AA", "AB", "AA")
+        Dim otherProduct As String = "XYZABCDEFGHIJK" & Utils.base36CheckSum("XYZABCDEFGHIJK")
+
+        Assert.False(lm.checkSerial("TS1A-BCDE-FGHI"))
+        Assert.False(lm.checkSerial(body & wrongCheck))
+        Assert.False(lm.checkSerial(otherProduct))
+    End Sub
+
+    <Fact>
+    Public Sub activationAndDeactivationCodesMustMatchTheInstallation()
+        Dim lm As LicenseManager = unlicensed("TS1")
+        lm.license = New License()
+        lm.license.serial = "TS1A-AAAA-AAAA-AAAA"
+        lm.license.time = HardwareHelper.readTimestamp()
+
+        Assert.False(lm.checkActivationCode("AAAA-AAAA-AAAA-AAAA"))
+        Assert.False(lm.checkActivationCode("AAAA-AAAA"))
+        Assert.False(lm.checkDeactivationCode("AAAA-AAAA-AAAA-AAAA"))
+    End Sub
+
+    <Fact>
+    Public Sub serialCharactersFourToSixCarryTheLicenceFlags()
+        Dim full As New License()
+        full.serial = "TS1C-A6AA-AAAA-AAAA"
+        Assert.Equal(License.LicenseFullE.FULL, full.full)
+        Assert.Equal(License.LicenseDemoPeriod.DAYS_15, full.demoPeriod)
+        Assert.Equal(License.HardwareCheckTypeE.PC, full.hardwareCheckType)
+        Assert.Equal(License.LicenseTypeE.SINGLE_USER, full.type)
+
+        Dim trial As New License()
+        trial.serial = "TS1BKJAAAAAAAAAA"
+        Assert.Equal(License.LicenseFullE.DEMO, trial.full)
+        Assert.Equal(License.LicenseDemoPeriod.MONTH_12, trial.demoPeriod)
+        Assert.Equal(License.HardwareCheckTypeE.USB, trial.hardwareCheckType)
+        Assert.Equal(License.LicenseTypeE.MULTI_USER, trial.type)
+    End Sub
+
+    <Fact>
+    Public Sub base36CheckSumFoldsEachPairOfCharacters()
+        Assert.Equal("", Utils.base36CheckSum("ABC"))
+        Assert.Equal("AA", Utils.base36CheckSum("AA"))
+        Assert.Equal("98", Utils.base36CheckSum("AB"))
+        Assert.Equal("AA", Utils.base36CheckSum("ABAB"))
+    End Sub
+
+    <Fact>
+    Public Sub installationCodeHoldsControlCharacterHardwareTimeAndChecksum()
+        Dim virtualLicence As New License()
+        virtualLicence.time = HardwareHelper.readTimestamp()
+        Dim virtualCode As String = New InstallationCodeBuilder().buildInstallationCode(virtualLicence, New SendData())
+        Assert.Equal(16, virtualCode.Length)
+        Assert.Equal("Y"c, virtualCode(0))
+        Assert.Equal(Utils.base36CheckSum(virtualCode.Substring(0, 14)), virtualCode.Substring(14))
+        Assert.Equal(virtualCode.Substring(0, 10), New InstallationCodeBuilder().buildInstallationCode(virtualLicence, New SendData()).Substring(0, 10))
+
+        Dim pcLicence As New License()
+        pcLicence.hardwareCheckType = License.HardwareCheckTypeE.PC
+        ' Five hours after 1 January 2010.
+        pcLicence.time = "1262322000"
+        Dim hardware As New SendData With {.mac_address = "00:00:00:00:00:FF", .volume_id = "9KS49T2707RL"}
+        Assert.Equal("AAAAHD07RLAAAFJY", New InstallationCodeBuilder().buildInstallationCode(pcLicence, hardware))
+    End Sub
+
+    <Fact>
+    Public Sub licenceServerRefusesEveryOperationAndAnswersTheProbe()
+        Dim lm As LicenseManager = unlicensed("TS1", SERVER & "licence")
+        lm.license = New License()
+        lm.license.serial = "TS1A-AAAA-AAAA-AAAA"
+        Dim web As New WebActivation()
+
+        For Each reply As ServerReply In {web.requestActivation(lm.license, "AAAAAAAAAAAAAAAA", lm.sendData),
+                                          web.requestCheck(lm.license, "AAAAAAAAAAAAAAAA", lm.sendData),
+                                          web.requestDeactivation(lm.license, "AAAAAAAAAAAAAAAA", lm.sendData)}
+            Assert.Equal(ServerReply.ROLLBACK, reply.action)
+            Assert.Equal("Licenza non riconosciuta dal server.", reply.message)
+        Next
+        Assert.True(Utils.IsConnectionAvailable())
+
+        unlicensed("TS1", DEAD_SERVER & "licence")
+        Assert.False(Utils.IsConnectionAvailable())
+    End Sub
+
+    <Fact>
+    Public Sub insertSerialPageChecksTheUserDataAndClosingLeavesNoLicence()
+        Dim lm As LicenseManager = unlicensed("TS1")
+        lm.license = New License()
+        Dim page As New WizardInsertSerial()
+        Using host As New FormMain With {.firstStep = page}
+            host.Show()
+            page.TextBoxSerialCode.Serial = "TS1AAAAAAAAAAAAA"
+            Assert.False(page.ImageButtonNext.Enabled)
+
+            click(page.ImageButtonNext)
+            Assert.Equal("Inserire nome e cognome.", page.Controls.OfType(Of WizardMessageError)().First().message)
+            page.TextBoxUser.Text = "Mario"
+            page.TextBoxSurname.Text = "Rossi"
+            page.TextBoxEMail.Text = "mario.rossi"
+            click(page.ImageButtonNext)
+            Assert.Equal("Indirizzo e-mail non valido.", page.Controls.OfType(Of WizardMessageError)().First().message)
+        End Using
+
+        Dim licensed As Boolean = True
+        Dim shown As String = closingWindow(GetType(FormMain), Sub() licensed = lm.checkLicense(),
+                                            Function(f) DirectCast(f, FormMain).currentPanel.GetType().Name)
+        Assert.Equal("WizardInsertSerial", shown)
+        Assert.False(licensed)
+    End Sub
+
+    <Fact>
+    Public Sub offlinePagesCheckTheirCodesAndDeactivationNeedsALicence()
+        Dim lm As LicenseManager = unlicensed("TZ9")
+        Assert.True(lm.deactivateLicense(False))
+        Dim message As String = closingWindow(GetType(FormMain), Sub() lm.deactivateLicense(True),
+                                              Function(f) DirectCast(DirectCast(f, FormMain).currentPanel, WizardMessageError).message)
+        Assert.Equal("Licenza non attivata.", message)
+
+        lm.license.serial = "TZ9A-AAAA-AAAA-AAAA"
+        Dim activation As New WizardOffLineActivation()
+        Dim noConnection As New NoConnectionFound()
+        Using host As New FormMain With {.firstStep = activation}
+            host.Show()
+            Assert.Equal(16, activation.TextBoxInstallationCode.Serial.Length)
+            activation.TextBoxActivationCode.Serial = "AAAAAAAAAAAAAAAA"
+            Assert.False(activation.ImageButtonNext.Enabled)
+
+            host.Controls.Add(noConnection)
+            noConnection.BringToFront()
+            Assert.Contains("Modalità telefonica.", noConnection.RichTextBoxSuggestion.Text)
+        End Using
+    End Sub
+End Class
