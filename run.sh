@@ -12,7 +12,9 @@ SERVER=stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe
 
 build() {
   dotnet build updater.sln -nologo -v q
-  gcc -shared -fPIC -o "$APP/libuser32.so" stubs/user32/user32.c
+  for dir in "$APP" tests/bin/Debug/net48; do
+    gcc -shared -fPIC -o "$dir/libuser32.so" stubs/user32/user32.c
+  done
 }
 
 # The registry value every Windows machine has and updateFont reads.

@@ -108,19 +108,17 @@ Public Class WorkflowTests
     End Sub
 
     <Fact>
-    Public Sub silentVerificationOnlyReportsTheIntegrity()
+    Public Sub silentSwitchOnlyReportsTheIntegrity()
         Dim damaged As String = makeProduct("2.3", True)
         Dim before As Dictionary(Of String, String) = tree(damaged)
-        Dim sound As String = makeProduct("2.3", False)
         Dim wm As clsWorkflowManager = clsWorkflowManager.getInstance()
-        wm.silent = True
         Try
-            Assert.True(loadConf(conf(SERVER, damaged)))
-            Dim damagedMessage As String = answeringMessageBox(AddressOf wm.processState)
+            writeConf(conf(SERVER, damaged))
+            Dim damagedMessage As String = answeringMessageBox(Sub() mInit.Main({mInit.SILENT_SWITCH}))
             ' The silent run stops at the check: the next call clears it.
             wm.processState()
-            Assert.True(loadConf(conf(SERVER, sound)))
-            Dim soundMessage As String = answeringMessageBox(AddressOf wm.processState)
+            writeConf(conf(SERVER, makeProduct("2.3", False)))
+            Dim soundMessage As String = answeringMessageBox(Sub() mInit.Main({mInit.SILENT_SWITCH}))
             wm.processState()
 
             Assert.Equal("Attenzione risultano alcuni file corrotti.", damagedMessage)
@@ -149,15 +147,28 @@ End Class
 ''' </summary>
 Public Class ConfigurationAndListTests
     <Fact>
-    Public Sub configurationComesFromTheEncryptedConfFile()
+    Public Sub startReadsTheEncryptedConfAndOpensTheWelcomePage()
+        writeConf("non è XML")
+        Dim message As String = answeringMessageBox(Sub() mInit.Main({}))
+        Assert.NotEmpty(constants.err)
+        Assert.Equal(constants.err, message)
+
         Assert.True(loadConf(conf(SERVER, "/prodotto", "/alternativa")))
         Assert.Equal("AlfaReader", constants.PRODOTTO)
         Assert.Equal("/prodotto", constants.LOCALPATH)
         Assert.Equal({"/alternativa"}, constants.ALTERNATIVEPATHS)
         Assert.Equal({"dati"}, constants.HD_FOLDER_PREVENT)
 
-        Assert.False(loadConf("non è XML"))
-        Assert.NotEmpty(constants.err)
+        ' Closing the wizard ends the program, so it is only hidden, and its handler is taken off the
+        ' workflow so that the other tests' runs do not drive it.
+        Dim wizard As New frmPrincipale()
+        wizard.Show()
+        Dim welcome As frm_welcome_screen = wizard.Controls.OfType(Of frm_welcome_screen)().Single()
+        Assert.True(welcome.Visible)
+        Assert.Equal(wizard.Panel1.Location, welcome.Location)
+        Assert.StartsWith("Benvenuto", welcome.lblText.Text)
+        wizard.Hide()
+        GetType(clsWorkflowManager).GetField("reportEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(clsWorkflowManager.getInstance(), Nothing)
     End Sub
 
     <Fact>

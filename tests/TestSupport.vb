@@ -16,10 +16,18 @@ Module TestSupport
     Public ReadOnly RELEASES As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../stubs/UpdateServer/data"))
 
     ''' <summary>
-    ''' Empties the configuration the module keeps from an earlier load, writes xml as the encrypted
-    ''' conf file and loads it the way App.exe does, from the working folder.
+    ''' Writes xml as the encrypted conf file and loads it the way App.exe does.
     ''' </summary>
     Public Function loadConf(ByVal xml As String) As Boolean
+        writeConf(xml)
+        Return constants.loadConstants()
+    End Function
+
+    ''' <summary>
+    ''' Empties the configuration the module keeps from an earlier load and writes xml as the
+    ''' encrypted conf file in a new working folder, where App.exe looks for it here.
+    ''' </summary>
+    Public Sub writeConf(ByVal xml As String)
         Dim constantsType As Type = GetType(Encryption.clsEncryption).Assembly.GetType("constants")
         For Each f As FieldInfo In constantsType.GetFields(BindingFlags.NonPublic Or BindingFlags.Static)
             If f.FieldType Is GetType(String) Then f.SetValue(Nothing, String.Empty)
@@ -34,8 +42,7 @@ Module TestSupport
             IO.File.WriteAllBytes(IO.Path.Combine(folder, "conf"), aes.CreateEncryptor().TransformFinalBlock(plain, 0, plain.Length))
         End Using
         Environment.CurrentDirectory = folder
-        Return constants.loadConstants()
-    End Function
+    End Sub
 
     ''' <summary>
     ''' The configuration of the README's start for the given product folders.
