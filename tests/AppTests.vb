@@ -161,14 +161,22 @@ Public Class ConfigurationAndListTests
 
         ' Closing the wizard ends the program, so it is only hidden, and its handler is taken off the
         ' workflow so that the other tests' runs do not drive it.
+        Dim failure As Exception = Nothing
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(sender, e) failure = e.Exception
+        AddHandler Application.ThreadException, onError
         Dim wizard As New frmPrincipale()
-        wizard.Show()
-        Dim welcome As frm_welcome_screen = wizard.Controls.OfType(Of frm_welcome_screen)().Single()
-        Assert.True(welcome.Visible)
-        Assert.Equal(wizard.Panel1.Location, welcome.Location)
-        Assert.StartsWith("Benvenuto", welcome.lblText.Text)
-        wizard.Hide()
-        GetType(clsWorkflowManager).GetField("reportEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(clsWorkflowManager.getInstance(), Nothing)
+        Try
+            wizard.Show()
+            Assert.Null(failure)
+            Dim welcome As frm_welcome_screen = wizard.Controls.OfType(Of frm_welcome_screen)().Single()
+            Assert.True(welcome.Visible)
+            Assert.Equal(wizard.Panel1.Location, welcome.Location)
+            Assert.StartsWith("Benvenuto", welcome.lblText.Text)
+        Finally
+            RemoveHandler Application.ThreadException, onError
+            wizard.Hide()
+            GetType(clsWorkflowManager).GetField("reportEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(clsWorkflowManager.getInstance(), Nothing)
+        End Try
     End Sub
 
     <Fact>
