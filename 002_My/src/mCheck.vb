@@ -252,16 +252,22 @@ Module mCheck
     ''' starts the count again at 0 for copyToFinalDestination.
     ''' </summary>
     Public Sub downloadfile()
-        If downloadedcount >= lFile.Count Then
-            downloadedcount = 0
-            Exit Sub
-        End If
-        Dim rel As String = lFile(downloadedcount)(0)
-        If Not download(constants.STARTURL & verPath & "/" & constants.PRODOTTO & "/" & rel.Replace("\", "/"), IO.Path.Combine(workFolder, "files", rel), rel) Then Exit Sub
+        Dim rel As String = nextEntry()
+        If rel Is Nothing OrElse Not download(constants.STARTURL & verPath & "/" & constants.PRODOTTO & "/" & rel.Replace("\", "/"), IO.Path.Combine(workFolder, "files", rel), rel) Then Exit Sub
         _doneSize = downloadedSize
         RaiseEvent download_finshed()
         downloadedcount += 1
     End Sub
+
+    ''' <summary>
+    ''' The path of entry downloadedcount of lFile, or Nothing after the last one, when the count
+    ''' starts again at 0.
+    ''' </summary>
+    Private Function nextEntry() As String
+        If downloadedcount < lFile.Count Then Return lFile(downloadedcount)(0)
+        downloadedcount = 0
+        Return Nothing
+    End Function
 
     Private Sub client_progress(ByVal percent As Integer, ByVal bytesRead As Long) Handles _client.progress
         downloadedSize = _doneSize + bytesRead
@@ -296,11 +302,8 @@ Module mCheck
     ''' after the last file starts the count again at 0.
     ''' </summary>
     Public Sub copyToFinalDestination()
-        If downloadedcount >= lFile.Count Then
-            downloadedcount = 0
-            Exit Sub
-        End If
-        Dim rel As String = lFile(downloadedcount)(0)
+        Dim rel As String = nextEntry()
+        If rel Is Nothing Then Exit Sub
         Try
             Dim dest As String = IO.Path.Combine(_productPath, rel)
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(dest))
