@@ -10,6 +10,21 @@ Public Class WorkflowTests
     Private ReadOnly _rows As New List(Of String)
     Private _versions As Object()
     Private _answer As eResponse
+    Private _workPage As frm_work_screen
+
+    Public Sub New()
+        startAtStartup()
+    End Sub
+
+    ''' <summary>
+    ''' A run that stops before END (a fault, the silent check, a failed test) leaves its last state
+    ''' behind, and the next processState call would only clear it.
+    ''' </summary>
+    Private Shared Sub startAtStartup()
+        For Each name As String In {"_currentState", "_prevState"}
+            GetType(clsWorkflowManager).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(clsWorkflowManager.getInstance(), clsWorkflowManager.eStato.STARTUP)
+        Next
+    End Sub
 
     ''' <summary>
     ''' One processState call, answering the version choice with answer as frmPrincipale does.
@@ -26,6 +41,10 @@ Public Class WorkflowTests
 
     Private Sub report(ByVal type As eEventType, ByVal args As Object)
         _events.Add(type)
+        ' frmPrincipale hands these on to the page shown, the work page during a run.
+        If _workPage IsNot Nothing AndAlso Not {eEventType.SHOW_LICENSE, eEventType.REQ_VERSION, eEventType.UI_LOCK, eEventType.UI_UNLOCK, eEventType.END, eEventType.ERROR}.Contains(type) Then
+            _workPage.updateUI(type, args)
+        End If
         If type = eEventType.SIGN_REPORT Then _rows.Add(CStr(args))
         If type = eEventType.REQ_VERSION Then
             _versions = args
@@ -43,11 +62,17 @@ Public Class WorkflowTests
     Public Sub repairRestoresTheDamagedFilesAndLogsTheOutcome()
         Dim product As String = makeProduct("2.3", True)
         Assert.True(loadConf(conf(SERVER, product)))
+        _workPage = New frm_work_screen()
+        _workPage.Show()
+        _workPage.initControl()
 
         run(eResponse.REPAIR)
 
         Assert.Equal(New Object() {"2.3", "2.5", "3.0"}, _versions)
         Assert.Equal({"lib/motore.txt", "programma.txt"}, _rows.OrderBy(Function(r) r))
+        Assert.Equal(_rows, _workPage.MyListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
+        Assert.All(_workPage.MyListView1.Items.Cast(Of ListViewItem)(), Sub(i) Assert.Equal("installato", i.SubItems(1).Text))
+        _workPage.Dispose()
         Assert.Contains(eEventType.SHOW_LICENSE, _events)
         Assert.Equal(eEventType.END, _events.Last())
         Assert.Equal(repaired("2.3"), tree(product))
@@ -100,8 +125,6 @@ Public Class WorkflowTests
         Assert.True(loadConf(conf(DEAD_SERVER, makeProduct("2.3", True))))
 
         Dim message As String = answeringMessageBox(Sub() run(eResponse.REPAIR))
-        ' The faulted state is left as the last one: the next call clears it.
-        clsWorkflowManager.getInstance().processState()
 
         Assert.StartsWith("Errore nel download di elenco delle versioni", message)
         Assert.Equal(eEventType.ERROR, _events.Last())
@@ -115,11 +138,9 @@ Public Class WorkflowTests
         Try
             writeConf(conf(SERVER, damaged))
             Dim damagedMessage As String = answeringMessageBox(Sub() mInit.Main({mInit.SILENT_SWITCH}))
-            ' The silent run stops at the check: the next call clears it.
-            wm.processState()
+            startAtStartup()
             writeConf(conf(SERVER, makeProduct("2.3", False)))
             Dim soundMessage As String = answeringMessageBox(Sub() mInit.Main({mInit.SILENT_SWITCH}))
-            wm.processState()
 
             Assert.Equal("Attenzione risultano alcuni file corrotti.", damagedMessage)
             Assert.Equal("Integro.", soundMessage)

@@ -22,9 +22,8 @@ Public Class myListView
     End Sub
 
     ''' <summary>
-    ''' dock places the control in the cell: Fill covers it, Left and Right keep the control's width
-    ''' against that side, any other value keeps its size at the cell's top left. fitCellWidth gives
-    ''' the control the full width of the cell whatever the dock.
+    ''' The control takes the cell's height at its left edge and keeps its own width, unless dock is
+    ''' Fill or fitCellWidth is set, which give it the cell's width.
     ''' </summary>
     Public Sub AddEmbeddedControl(ByVal c As Control, ByVal column As Integer, ByVal row As Integer, ByVal dock As DockStyle, ByVal fitCellWidth As Boolean)
         RemoveEmbeddedControl(GetEmbeddedControl(column, row))
@@ -58,15 +57,7 @@ Public Class myListView
                 cell.X += Columns(i).Width
             Next
             cell.Width = Columns(e.column).Width
-            Dim bounds As New Rectangle(cell.X, cell.Y, e.control.Width, cell.Height)
-            If e.dock = DockStyle.Fill Or e.fitCellWidth Then
-                bounds.Width = cell.Width
-            ElseIf e.dock = DockStyle.Right Then
-                bounds.X = cell.Right - bounds.Width
-            ElseIf e.dock <> DockStyle.Left Then
-                bounds.Height = e.control.Height
-            End If
-            e.control.Bounds = bounds
+            e.control.Bounds = New Rectangle(cell.X, cell.Y, If(e.dock = DockStyle.Fill Or e.fitCellWidth, cell.Width, e.control.Width), cell.Height)
             e.control.Visible = cell.Bottom > 0 And cell.Top < ClientSize.Height
         Next
     End Sub
