@@ -1,5 +1,3 @@
-Imports System.Net
-
 ' Stand-in for the hosts the App and the licensing part talk to: the update server, the logger and
 ' the licence server, in one HttpListener on 127.0.0.1.
 '   UpdateServer.exe port dataFolder logFile
@@ -13,6 +11,8 @@ Imports System.Net
 '   POST /log                                the form is appended as one line to logFile
 '   GET  /licence?test=true                  200, the connection probe
 '   POST /licence                            every licence operation is refused
+Imports System.Net
+
 Module Server
     Private _data As String
     Private _logFile As String
