@@ -132,6 +132,59 @@ Public Class LicensingTests
     End Sub
 
     <Fact>
+    Public Sub onlineActivationShowsTheRefusalWholeAndItsCloseButtonGoesBackToSerialEntry()
+        Dim lm As LicenseManager = unlicensed("TS1", SERVER & "licence")
+        lm.license = New License()
+        lm.license.serial = "TS1A-AAAA-AAAA-AAAA"
+        Dim serialPage As New WizardInsertSerial()
+        Dim activation As New WizardOnlineActivation()
+        Using host As New FormMain With {.firstStep = serialPage}
+            host.Show()
+            serialPage.OnNextStep(EventArgs.Empty, activation)
+            Dim refusal As WizardMessageError = Nothing
+            For i As Integer = 1 To 100
+                Application.DoEvents()
+                refusal = activation.Controls.OfType(Of WizardMessageError)().FirstOrDefault()
+                If refusal IsNot Nothing Then Exit For
+                Threading.Thread.Sleep(100)
+            Next
+            Assert.Equal("Licenza non riconosciuta dal server.", refusal.message)
+            Assert.Equal(refusal.TextBox1.GetLineFromCharIndex(0), refusal.TextBox1.GetLineFromCharIndex(refusal.message.Length - 1))
+
+            click(refusal.ImageButtonClose)
+            Assert.Same(serialPage, host.currentPanel)
+            Assert.Equal("", lm.license.serial)
+            serialPage.TextBoxCompany.Focus()
+            Application.DoEvents()
+            Assert.True(serialPage.TextBoxCompany.Focused)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub trialPageCountsTheDaysLeftAndOffersANewLicenceOnceElapsed()
+        Dim lm As LicenseManager = unlicensed("TS1")
+        lm.license = New License()
+        lm.license.demoPeriod = License.LicenseDemoPeriod.DAYS_15
+        lm.license.demoLastStartDate = Date.Now.AddDays(-1)
+        lm.license.demoEndDate = lm.license.demoLastStartDate.AddDays(2)
+        Dim running As New WizardDemoPeriod()
+        Using host As New FormMain With {.firstStep = running}
+            host.Show()
+            Assert.Equal(lm.license.demoEndDate.ToString("dd/MM/yyyy"), running.LabelPeriod.Text)
+            Assert.Equal("3", running.LabelDays.Text)
+            Assert.False(running.ImageButtonNewLicense.Visible)
+        End Using
+
+        lm.license.demoEndDate = Date.Now.AddDays(-1)
+        Dim elapsed As New WizardDemoPeriod()
+        Using host As New FormMain With {.firstStep = elapsed}
+            host.Show()
+            Assert.Equal("0", elapsed.LabelDays.Text)
+            Assert.True(elapsed.ImageButtonNewLicense.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub offlinePagesCheckTheirCodesAndDeactivationNeedsALicence()
         Dim lm As LicenseManager = unlicensed("TZ9")
         Assert.True(lm.deactivateLicense(False))
