@@ -69,6 +69,24 @@ Public Class LicensingTests
     End Sub
 
     <Fact>
+    Public Sub sliceGivesTheRangeAndFolderCleanupEmptiesSubfoldersToo()
+        Assert.Equal({2, 3}, Utils.Slice({1, 2, 3, 4}, 1, 3))
+
+        Dim folder As String = newFolder()
+        IO.Directory.CreateDirectory(IO.Path.Combine(folder, "sub", "deeper"))
+        IO.File.WriteAllText(IO.Path.Combine(folder, "sub", "file.txt"), "x")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "top.txt"), "x")
+        Assert.True(Utils.deleteFolderContent(folder))
+        Assert.Empty(IO.Directory.GetFileSystemEntries(folder))
+    End Sub
+
+    <Fact>
+    Public Sub activationDataKeepsASingleUsbCode()
+        Dim data As New SendData With {.usb_codes = New List(Of String) From {"USB0001"}}
+        Assert.Contains("&usb_codes=USB0001 ", Utils.serializeObject(data, "&"))
+    End Sub
+
+    <Fact>
     Public Sub installationCodeHoldsControlCharacterHardwareTimeAndChecksum()
         Dim virtualLicence As New License()
         virtualLicence.time = HardwareHelper.readTimestamp()
@@ -129,6 +147,25 @@ Public Class LicensingTests
                                             Function(f) DirectCast(f, FormMain).currentPanel.GetType().Name)
         Assert.Equal("WizardInsertSerial", shown)
         Assert.False(licensed)
+    End Sub
+
+    <Fact>
+    Public Sub termsPageArrowsScrollToTheLastLineAndBack()
+        Dim page As New WizardApprove()
+        Using host As New FormMain With {.firstStep = page}
+            host.Show()
+            For i As Integer = 1 To 5
+                click(page.ImageButton1)
+            Next
+            Dim tb As TextBox = page.TextBoxLicense
+            Assert.Equal(1.0F, page.ImageScrollBar.value)
+            Assert.True(tb.SelectionStart > 0)
+            Assert.DoesNotContain(vbLf, tb.Text.Substring(tb.SelectionStart))
+            For i As Integer = 1 To 5
+                click(page.ImageButtonSu)
+            Next
+            Assert.Equal(0, tb.SelectionStart)
+        End Using
     End Sub
 
     <Fact>

@@ -59,6 +59,11 @@ Public Class ImageAnimated
         Me.BackgroundImage = _frames(_currentFrame)
     End Sub
 
+    Private Sub ImageAnimated_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If _timer IsNot Nothing Then _timer.Dispose()
+        If _frames IsNot Nothing Then _frames.ForEach(Sub(frame) frame.Dispose())
+    End Sub
+
     Public Property ImageName() As String
         Get
             Return _ImageName

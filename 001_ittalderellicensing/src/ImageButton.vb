@@ -24,7 +24,7 @@ Public Class ImageButton
 
     End Sub
 
-    Private Sub ImageButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter
+    Private Sub ImageButton_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter, Me.MouseUp
         _status = "_2"
         Me.Cursor = Cursors.Hand
         loadBitmap()
@@ -54,10 +54,12 @@ Public Class ImageButton
         If ImageName = "" Then
             Exit Sub
         End If
+        Dim previous As Bitmap = bmp
         bmp = My.Resources.ResourceManager.GetObject(ImageName)
         Me.Width = bmp.Width
         Me.Height = bmp.Height
         Me.BackgroundImage = bmp
+        If previous IsNot Nothing Then previous.Dispose()
 
     End Sub
 

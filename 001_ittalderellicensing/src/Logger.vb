@@ -63,7 +63,7 @@ Public Class Logger
             Dim text As String = ora.ToUniversalTime() & " " & level.ToString() & ": " & mesage
 
             If Not (e Is Nothing) Then
-                text &= "\n" & e.Message & "\n" & e.StackTrace
+                text &= Environment.NewLine & e.Message & Environment.NewLine & e.StackTrace
             End If
 
             If (s Is Nothing OrElse s.BaseStream Is Nothing) Then

@@ -105,7 +105,7 @@ Public Class Utils
             Return Nothing
         End If
         Dim length As Integer = _end - start
-        Dim result(length) As T
+        Dim result(length - 1) As T
         For i As Integer = 0 To length - 1
             result(i) = source(i + start)
         Next
@@ -189,7 +189,7 @@ Public Class Utils
                 val = CallByName(obj, fi.Name, CallType.Get)
             Else
                 value_list = CallByName(obj, fi.Name, CallType.Get)
-                If value_list.Count < 2 Then Continue For
+                If value_list.Count < 1 Then Continue For
                 For Each str As String In value_list
                     val &= str & " "
                 Next
@@ -206,6 +206,7 @@ Public Class Utils
         For Each prop As PropertyInfo In ps
             val = ""
             val = CallByName(obj, prop.Name, CallType.Get)
+            If Not val Is Nothing Then val = val.Replace(delimiter, " ").Replace("=", " ")
             s = s & delimiter & prop.Name & "=" & val
         Next
 
@@ -243,8 +244,8 @@ Public Class Utils
         folders = Directory.GetFileSystemEntries(path)
         For Each fd As String In folders
             If Directory.Exists(fd) Then
-                ' se volessimo cancellare le sottocartelle
-                Directory.Delete(fd)
+                ' cancella la sottocartella con il suo contenuto
+                Directory.Delete(fd, True)
             Else
                 File.Delete(fd)
             End If

@@ -65,7 +65,7 @@ Public Class WizardApprove
 
         If numLines < 0 Then increment = -1
 
-        For i As Integer = 0 To numLines Step increment
+        For i As Integer = increment To numLines Step increment
             If numLines > 0 Then
                 SendMessage(ctr.Handle, WM_VSCROLL, _
                     Convert.ToInt32(SB_LINEDOWN), IntPtr.Zero)
@@ -119,9 +119,10 @@ Public Class WizardApprove
 
         tb.SelectionStart = TextBoxLicense.TextLength
 
-        'returns zero-based line count
+        'returns zero-based line count; Mono numbers the lines from 1, so the first character's line is
+        'taken off
 
-        Dim numLines As Integer = tb.GetLineFromCharIndex(TextBoxLicense.TextLength)
+        Dim numLines As Integer = tb.GetLineFromCharIndex(TextBoxLicense.TextLength) - tb.GetLineFromCharIndex(0)
 
 
         ' restore user's selection

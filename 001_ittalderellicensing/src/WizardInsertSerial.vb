@@ -27,6 +27,7 @@ Public Class WizardInsertSerial
     Private Sub msgButtonOk_click(ByVal sender As Control, ByVal e As System.EventArgs)
 
         Me.Controls.Remove(sender.Parent)
+        sender.Parent.Dispose()
 
     End Sub
 
