@@ -348,7 +348,7 @@ Public Class clsWorkflowManager
 
                 Case eStato.FILESDOWNLOAD
                     ' for each file in list
-                    For i = 0 To mCheck.lFile.Count
+                    For i = 0 To mCheck.lFile.Count - 1
                         mCheck.downloadfile()
                         If _currentState = eStato.FAULTED Then
                             Exit For
@@ -359,7 +359,7 @@ Public Class clsWorkflowManager
                     End If
                 Case eStato.INSTALL_FILES
                     mCheck.checkFolders()
-                    For i = 0 To mCheck.lFile.Count
+                    For i = 0 To mCheck.lFile.Count - 1
                         mCheck.copyToFinalDestination()
                         If _currentState = eStato.FAULTED Then
                             Exit For

@@ -248,26 +248,15 @@ Module mCheck
     End Sub
 
     ''' <summary>
-    ''' Downloads entry downloadedcount of lFile to the work folder. The call after the last file
-    ''' starts the count again at 0 for copyToFinalDestination.
+    ''' Downloads entry downloadedcount of lFile to the work folder.
     ''' </summary>
     Public Sub downloadfile()
-        Dim rel As String = nextEntry()
-        If rel Is Nothing OrElse Not download(constants.STARTURL & verPath & "/" & constants.PRODOTTO & "/" & rel.Replace("\", "/"), IO.Path.Combine(workFolder, "files", rel), rel) Then Exit Sub
+        Dim rel As String = lFile(downloadedcount)(0)
+        If Not download(constants.STARTURL & verPath & "/" & constants.PRODOTTO & "/" & rel.Replace("\", "/"), IO.Path.Combine(workFolder, "files", rel), rel) Then Exit Sub
         _doneSize = downloadedSize
         RaiseEvent download_finshed()
         downloadedcount += 1
     End Sub
-
-    ''' <summary>
-    ''' The path of entry downloadedcount of lFile, or Nothing after the last one, when the count
-    ''' starts again at 0.
-    ''' </summary>
-    Private Function nextEntry() As String
-        If downloadedcount < lFile.Count Then Return lFile(downloadedcount)(0)
-        downloadedcount = 0
-        Return Nothing
-    End Function
 
     Private Sub client_progress(ByVal percent As Integer, ByVal bytesRead As Long) Handles _client.progress
         downloadedSize = _doneSize + bytesRead
@@ -285,9 +274,11 @@ Module mCheck
     End Function
 
     ''' <summary>
-    ''' Creates in the product folder every folder of the reference list.
+    ''' Creates in the product folder every folder of the reference list; the copies that follow
+    ''' start again at the first file.
     ''' </summary>
     Public Sub checkFolders()
+        downloadedcount = 0
         Try
             For Each fld As clsSignatureGenerator.folder In _folderList
                 IO.Directory.CreateDirectory(IO.Path.Combine(_productPath, fld.path))
@@ -298,12 +289,10 @@ Module mCheck
     End Sub
 
     ''' <summary>
-    ''' Copies entry downloadedcount of lFile from the work folder into the product folder. The call
-    ''' after the last file starts the count again at 0.
+    ''' Copies entry downloadedcount of lFile from the work folder into the product folder.
     ''' </summary>
     Public Sub copyToFinalDestination()
-        Dim rel As String = nextEntry()
-        If rel Is Nothing Then Exit Sub
+        Dim rel As String = lFile(downloadedcount)(0)
         Try
             Dim dest As String = IO.Path.Combine(_productPath, rel)
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(dest))
