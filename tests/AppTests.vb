@@ -243,6 +243,36 @@ Public Class ConfigurationAndListTests
     End Sub
 
     <Fact>
+    Public Sub versionCheckBarStopsWhenTheCheckEnds()
+        Using page As New frm_checkversion_screen()
+            page.Show()
+            page.updateUI(eEventType.START_GENERIC_PROGRESS, Nothing)
+            ' The ticks meanwhile wait for this thread in Invoke.
+            Threading.Thread.Sleep(250)
+            page.updateUI(eEventType.END_GENERIC_PROGRESS, Nothing)
+            Dim values As New List(Of Integer)
+            For i As Integer = 1 To 80
+                Application.DoEvents()
+                Threading.Thread.Sleep(10)
+                If i Mod 40 = 0 Then values.Add(page.MyProgressBar1.Value)
+            Next
+            Assert.Equal(values(0), values(1))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub choicePageKeepsItsOptionsWhenTheSameListIsSetAgain()
+        Using page As New frm_choose_screen()
+            page.options = New List(Of frm_choose_screen.optionItem) From {New frm_choose_screen.optionItem("Ripara", eResponse.REPAIR)}
+            Dim extended As List(Of frm_choose_screen.optionItem) = page.options
+            extended.Add(New frm_choose_screen.optionItem("Annulla", eResponse.CANCEL))
+            page.options = extended
+            Assert.Equal({"Ripara", "Annulla"}, page.GroupBox1.Controls.Cast(Of Control).Select(Function(c) c.Text))
+            Assert.Equal(CInt(eResponse.CANCEL), page.selectedId)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub referenceListFindsChangedAndMissingFilesOutsideTheIgnoredFolders()
         Dim folder As String = makeProduct("2.3", False) & "/"
         Dim list As String = IO.Path.Combine(newFolder(), "list.xml")

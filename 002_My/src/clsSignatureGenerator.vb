@@ -131,6 +131,7 @@ Public Class clsSignatureGenerator
                 Case System.Xml.XmlNodeType.ProcessingInstruction
             End Select
         End While
+        reader.Close()
         Dim index As Integer = 0
         For Each myEnum In _fileList
             Dim fl = DirectCast(myEnum, FileEntry)
@@ -163,7 +164,6 @@ Public Class clsSignatureGenerator
                 End If
             End If
         Next
-        reader.Close()
         RaiseEvent checkComplete(_fileDemaged, _folderList, _totalSize)
     End Sub
 

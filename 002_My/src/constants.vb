@@ -178,6 +178,7 @@ Module constants
         Dim reg As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(psub)
         If Not reg Is Nothing Then
             path = reg.GetValue(_productname.ToLower())
+            reg.Close()
             If Not path Is Nothing AndAlso path.Length > 0 Then
                 _bAdminReq = False
                 Return path
@@ -189,6 +190,7 @@ Module constants
                 reg = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(psub)
                 If Not reg Is Nothing Then
                     path = reg.GetValue(_productname.ToLower())
+                    reg.Close()
                     If Not path Is Nothing AndAlso path.Length > 0 Then
                         _bAdminReq = False
                         Return path
@@ -204,22 +206,23 @@ Module constants
             reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(psub)
             If Not reg Is Nothing Then
                 path = reg.GetValue(_productname.ToLower())
+                reg.Close()
                 If Not path Is Nothing AndAlso path.Length > 0 Then
                     ' ADMIN_REQ becomes True only when the path comes from the plain LocalMachine
                     ' key.
                     _bAdminReq = True
                     Return path
                 End If
-            Else
-                'searching in Wow6432Node
-                psub = regpath.Replace("REG:", "Software\Wow6432Node\")
-                reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(psub)
-                If Not reg Is Nothing Then
-                    path = reg.GetValue(_productname.ToLower())
-                    If Not path Is Nothing AndAlso path.Length > 0 Then
-                        _bAdminReq = False
-                        Return path
-                    End If
+            End If
+            'searching in Wow6432Node
+            psub = regpath.Replace("REG:", "Software\Wow6432Node\")
+            reg = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(psub)
+            If Not reg Is Nothing Then
+                path = reg.GetValue(_productname.ToLower())
+                reg.Close()
+                If Not path Is Nothing AndAlso path.Length > 0 Then
+                    _bAdminReq = False
+                    Return path
                 End If
             End If
         End If

@@ -9,6 +9,7 @@ Partial Class frm_checkversion_screen
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then _tmr.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

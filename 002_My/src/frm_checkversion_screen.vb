@@ -41,8 +41,11 @@ Public Class frm_checkversion_screen
     ''' </summary>
     Private Sub timer_elapsed(ByVal sender As Object, ByVal e As EventArgs)
         Me.tmrUpdate()
-        _tmr.Interval = 100
-        _tmr.Start()
+        ' Restarted only while no EndProcessing has stopped it in the meantime.
+        If _tmr.Enabled Then
+            _tmr.Interval = 100
+            _tmr.Start()
+        End If
     End Sub
 
     Private Delegate Sub _tmrUpdate()

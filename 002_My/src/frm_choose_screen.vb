@@ -58,10 +58,12 @@ Public Class frm_choose_screen
         End Get
         Set(value As List(Of optionItem))
             'store theese options
-            _lOptions.Clear()
-            _lOptions.AddRange(value)
+            _lOptions = New List(Of optionItem)(value)
             'View it
             With Me.GroupBox1
+                For Each removed As Control In .Controls.Cast(Of Control).ToList()
+                    removed.Dispose()
+                Next
                 .Controls.Clear()
                 Dim i As Integer = 0
                 For Each opt In _lOptions

@@ -105,5 +105,6 @@ Public Class frm_license_screen
         Dim frmInfoPrivacy As frmInformativaPrivacy = New frmInformativaPrivacy()
         frmInfoPrivacy.RichTextBox1.Rtf = _rtfInformativa
         frmInfoPrivacy.ShowDialog()
+        frmInfoPrivacy.Dispose()
     End Sub
 End Class

@@ -237,7 +237,7 @@ Public Class frm_work_screen
         If i = _fase Then Exit Sub
 
         ' Labels are found by Name, so phase i needs a label named lbl_fase_i. Any other value,
-        ' such as -1, sets every phase label to regular and leaves _fase unchanged.
+        ' such as -1, sets every phase label to regular and becomes _fase.
         If Controls.ContainsKey("lbl_fase_" + i.ToString) Then
             For Each lbl As Control In Controls
                 ' lbl_fase_2_size also matches this prefix, so it is always set back to regular
@@ -259,6 +259,7 @@ Public Class frm_work_screen
                     DirectCast(lbl, Label).Font = New Font(f.FontFamily, f.Size, FontStyle.Regular, f.Unit)
                 End If
             Next
+            _fase = i
         End If
     End Sub
 

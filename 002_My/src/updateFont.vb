@@ -10,6 +10,7 @@ Public Class updateFont
         Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey("Control Panel\\Desktop\\WindowMetrics\\", False)
         Dim scale As Single = 0
         Dim dpi = key.GetValue("AppliedDPI")
+        key.Close()
 
         If dpi = 96 Or dpi = 144 Or dpi = 192 Then
             scale = 1.4
