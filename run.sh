@@ -7,7 +7,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 PORT=${PORT:-8765}
-APP=002_My/src/bin/Debug/net48
+APP=App/bin/Debug/net48
 SERVER=stubs/UpdateServer/bin/Debug/net48/UpdateServer.exe
 
 build() {
@@ -39,7 +39,7 @@ make_product() { # $1: folder
 
 # Writes the encrypted conf beside App.exe, as clsEncryption.DecryptFile reads it.
 write_conf() { # $1: plain XML file
-  local key; key=$(sed -n 's/.*Const KEY As String = "\(.*\)"/\1/p' 002_My/src/constants.vb)
+  local key; key=$(sed -n 's/.*Const KEY As String = "\(.*\)"/\1/p' App/constants.vb)
   openssl enc -aes-256-cbc -K "$(printf %s "$key" | sha256sum | cut -c1-64)" \
     -iv "$(printf %s "$key" | md5sum | cut -c1-32)" -in "$1" -out "$APP/conf"
 }
@@ -86,7 +86,7 @@ case ${1:-} in
     mono "$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
       tests/bin/Debug/net48/Tests.dll -noshadow -parallel none | tee /tmp/xunit.out
     ;;
-  licensing) (cd 001_ittalderellicensing/src/bin/Debug/net48 && mono ittalderellicensing.exe) ;;
+  licensing) (cd ittalderellicensing/bin/Debug/net48 && mono ittalderellicensing.exe) ;;
   app) shift; app "$@" ;;
   *) sed -n '2,5p' "$0"; exit 2 ;;
 esac
