@@ -12,7 +12,7 @@ Public Class HardDrive
     Private _model As String = ""
     Private _type As String = ""
     Private _serialNo As String = ""
-    Private _devideId As String = ""
+    Private _deviceId As String = ""
     Private _index As String = ""
 
     Public Property caption() As String
@@ -37,12 +37,12 @@ Public Class HardDrive
         End Set
     End Property
 
-    Public Property devideId() As String
+    Public Property deviceId() As String
         Get
-            Return _devideId
+            Return _deviceId
         End Get
         Set(ByVal value As String)
-            _devideId = value
+            _deviceId = value
         End Set
     End Property
 

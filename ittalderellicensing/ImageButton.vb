@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 
 ''' <summary>
-''' Picture button that picks a resource by suffix: inamgeName alone when idle, "_2" on hover, and
+''' Picture button that picks a resource by suffix: imageName alone when idle, "_2" on hover, and
 ''' "_X" while pressed. A press falls back to "_2" when no "_X" image exists.
 ''' </summary>
 Public Class ImageButton
@@ -63,7 +63,7 @@ Public Class ImageButton
 
     End Sub
 
-    Public Property inamgeName() As String
+    Public Property imageName() As String
         Get
             Return _imageName
         End Get

@@ -28,7 +28,7 @@ Partial Class ImageScrollBar
         'ImageButtonCursor
         '
         Me.ImageButtonCursor.BackColor = System.Drawing.Color.Transparent
-        Me.ImageButtonCursor.inamgeName = "SCROLLER"
+        Me.ImageButtonCursor.imageName = "SCROLLER"
         Me.ImageButtonCursor.Location = New System.Drawing.Point(3, 3)
         Me.ImageButtonCursor.Name = "ImageButtonCursor"
         Me.ImageButtonCursor.Size = New System.Drawing.Size(25, 41)

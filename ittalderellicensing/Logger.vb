@@ -53,14 +53,14 @@ Public Class Logger
         write(Logger.logLevel.ERROR, Message, e)
     End Sub
 
-    Private Shared Sub write(level As Logger.logLevel, mesage As String, e As Exception)
+    Private Shared Sub write(level As Logger.logLevel, message As String, e As Exception)
         If (level < minLogLevel) Then
             Return
         End If
 
         Try
             Dim ora As DateTime = DateTime.Now
-            Dim text As String = ora.ToUniversalTime() & " " & level.ToString() & ": " & mesage
+            Dim text As String = ora.ToUniversalTime() & " " & level.ToString() & ": " & message
 
             If Not (e Is Nothing) Then
                 text &= Environment.NewLine & e.Message & Environment.NewLine & e.StackTrace

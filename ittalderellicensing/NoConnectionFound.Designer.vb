@@ -45,7 +45,7 @@ Partial Class NoConnectionFound
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -56,7 +56,7 @@ Partial Class NoConnectionFound
         Me.ImageButton1.BackColor = System.Drawing.Color.Transparent
         Me.ImageButton1.BackgroundImage = CType(resources.GetObject("ImageButton1.BackgroundImage"), System.Drawing.Image)
         Me.ImageButton1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButton1.inamgeName = "P_RIPROVA"
+        Me.ImageButton1.imageName = "P_RIPROVA"
         Me.ImageButton1.Location = New System.Drawing.Point(195, 395)
         Me.ImageButton1.Name = "ImageButton1"
         Me.ImageButton1.Size = New System.Drawing.Size(198, 22)
@@ -67,7 +67,7 @@ Partial Class NoConnectionFound
         Me.ImageButton2.BackColor = System.Drawing.Color.Transparent
         Me.ImageButton2.BackgroundImage = CType(resources.GetObject("ImageButton2.BackgroundImage"), System.Drawing.Image)
         Me.ImageButton2.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButton2.inamgeName = "P_CONFIGURAZIONE"
+        Me.ImageButton2.imageName = "P_CONFIGURAZIONE"
         Me.ImageButton2.Location = New System.Drawing.Point(40, 395)
         Me.ImageButton2.Name = "ImageButton2"
         Me.ImageButton2.Size = New System.Drawing.Size(62, 22)

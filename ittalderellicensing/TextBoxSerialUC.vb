@@ -326,13 +326,13 @@ Public Class TextBoxSerialUC
             Return Me._BackColor
         End Get
         Set(ByVal value As Color)
-            ' Takes effect only at the next Load. Unlike TextColr, boxes that already exist are
+            ' Takes effect only at the next Load. Unlike TextColor, boxes that already exist are
             ' not recoloured.
             Me._BackColor = value
         End Set
     End Property
 
-    Public Property TextColr() As Color
+    Public Property TextColor() As Color
         Get
             Return Me._ForeColor
         End Get

@@ -37,7 +37,7 @@ Partial Class WizardApprove
         Me.ImageButtonAccetto.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonAccetto.BackgroundImage = CType(resources.GetObject("ImageButtonAccetto.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonAccetto.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonAccetto.inamgeName = "ACCETTO_TERMINI"
+        Me.ImageButtonAccetto.imageName = "ACCETTO_TERMINI"
         Me.ImageButtonAccetto.Location = New System.Drawing.Point(67, 400)
         Me.ImageButtonAccetto.Name = "ImageButtonAccetto"
         Me.ImageButtonAccetto.Size = New System.Drawing.Size(198, 22)
@@ -48,7 +48,7 @@ Partial Class WizardApprove
         Me.ImageButtonNonAccetto.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonNonAccetto.BackgroundImage = CType(resources.GetObject("ImageButtonNonAccetto.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonNonAccetto.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonNonAccetto.inamgeName = "NON_ACCETTO_TERMINI"
+        Me.ImageButtonNonAccetto.imageName = "NON_ACCETTO_TERMINI"
         Me.ImageButtonNonAccetto.Location = New System.Drawing.Point(294, 400)
         Me.ImageButtonNonAccetto.Name = "ImageButtonNonAccetto"
         Me.ImageButtonNonAccetto.Size = New System.Drawing.Size(198, 22)
@@ -59,7 +59,7 @@ Partial Class WizardApprove
         Me.ImageButtonSu.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonSu.BackgroundImage = CType(resources.GetObject("ImageButtonSu.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonSu.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonSu.inamgeName = "SU"
+        Me.ImageButtonSu.imageName = "SU"
         Me.ImageButtonSu.Location = New System.Drawing.Point(521, 332)
         Me.ImageButtonSu.Name = "ImageButtonSu"
         Me.ImageButtonSu.Size = New System.Drawing.Size(32, 34)
@@ -70,7 +70,7 @@ Partial Class WizardApprove
         Me.ImageButton1.BackColor = System.Drawing.Color.Transparent
         Me.ImageButton1.BackgroundImage = CType(resources.GetObject("ImageButton1.BackgroundImage"), System.Drawing.Image)
         Me.ImageButton1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButton1.inamgeName = "GIU"
+        Me.ImageButton1.imageName = "GIU"
         Me.ImageButton1.Location = New System.Drawing.Point(521, 366)
         Me.ImageButton1.Name = "ImageButton1"
         Me.ImageButton1.Size = New System.Drawing.Size(32, 34)
@@ -81,7 +81,7 @@ Partial Class WizardApprove
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)

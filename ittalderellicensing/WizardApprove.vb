@@ -68,10 +68,10 @@ Public Class WizardApprove
         For i As Integer = increment To numLines Step increment
             If numLines > 0 Then
                 SendMessage(ctr.Handle, WM_VSCROLL, _
-                    Convert.ToInt32(SB_LINEDOWN), IntPtr.Zero)
+                    SB_LINEDOWN, IntPtr.Zero)
             Else
                 SendMessage(ctr.Handle, WM_VSCROLL, _
-                    Convert.ToInt32(SB_LINEUP), IntPtr.Zero)
+                    SB_LINEUP, IntPtr.Zero)
             End If
         Next
     End Sub

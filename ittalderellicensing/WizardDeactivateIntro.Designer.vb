@@ -32,7 +32,7 @@ Partial Class WizardDeactivateIntro
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -42,7 +42,7 @@ Partial Class WizardDeactivateIntro
         '
         Me.ImageButton1.BackColor = System.Drawing.Color.Transparent
         Me.ImageButton1.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButton1.inamgeName = "P_DISATTIVA"
+        Me.ImageButton1.imageName = "P_DISATTIVA"
         Me.ImageButton1.Location = New System.Drawing.Point(192, 305)
         Me.ImageButton1.Name = "ImageButton1"
         Me.ImageButton1.Size = New System.Drawing.Size(347, 71)

@@ -58,7 +58,7 @@ Partial Class WizardDemoPeriod
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(536, 11)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -69,7 +69,7 @@ Partial Class WizardDemoPeriod
         Me.ImageButtonNewLicense.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonNewLicense.BackgroundImage = CType(resources.GetObject("ImageButtonNewLicense.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonNewLicense.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonNewLicense.inamgeName = "P_ATTIVA_NUOVA_LICENZA"
+        Me.ImageButtonNewLicense.imageName = "P_ATTIVA_NUOVA_LICENZA"
         Me.ImageButtonNewLicense.Location = New System.Drawing.Point(192, 395)
         Me.ImageButtonNewLicense.Name = "ImageButtonNewLicense"
         Me.ImageButtonNewLicense.Size = New System.Drawing.Size(198, 22)

@@ -77,7 +77,7 @@ Partial Class WizardInsertSerial
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -88,7 +88,7 @@ Partial Class WizardInsertSerial
         Me.ImageButtonNext.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonNext.BackgroundImage = CType(resources.GetObject("ImageButtonNext.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonNext.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonNext.inamgeName = "P_AVANTI"
+        Me.ImageButtonNext.imageName = "P_AVANTI"
         Me.ImageButtonNext.Location = New System.Drawing.Point(192, 395)
         Me.ImageButtonNext.Name = "ImageButtonNext"
         Me.ImageButtonNext.Size = New System.Drawing.Size(198, 22)
@@ -104,7 +104,7 @@ Partial Class WizardInsertSerial
         Me.TextBoxSerialCode.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxSerialCode.TabIndex = 50
         Me.TextBoxSerialCode.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxSerialCode.TextColr = System.Drawing.Color.Black
+        Me.TextBoxSerialCode.TextColor = System.Drawing.Color.Black
         '
         'WizardInsertSerial
         '

@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class WizardInsertSerial
 
-    Private Sub WizardOnLineActivation_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub WizardInsertSerial_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Me.ImageButtonNext.Enabled = False
     End Sub
 
@@ -103,7 +103,7 @@ Public Class WizardInsertSerial
     ''' Runs on every serial edit; Next follows checkSerial each time, so changing a valid serial
     ''' disables it again.
     ''' </summary>
-    Private Sub TextBoxSerialCode_SizeChanged(ByVal sender As TextBoxSerialUC, ByVal serial As String) Handles TextBoxSerialCode.SerialChange
+    Private Sub TextBoxSerialCode_SerialChange(ByVal sender As TextBoxSerialUC, ByVal serial As String) Handles TextBoxSerialCode.SerialChange
 
         Dim res As Boolean = instance.checkSerial(serial)
 

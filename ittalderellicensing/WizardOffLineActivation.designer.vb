@@ -35,7 +35,7 @@ Partial Class WizardOffLineActivation
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(534, 14)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -46,7 +46,7 @@ Partial Class WizardOffLineActivation
         Me.ImageButtonNext.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonNext.BackgroundImage = CType(resources.GetObject("ImageButtonNext.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonNext.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonNext.inamgeName = "P_AVANTI"
+        Me.ImageButtonNext.imageName = "P_AVANTI"
         Me.ImageButtonNext.Location = New System.Drawing.Point(192, 396)
         Me.ImageButtonNext.Name = "ImageButtonNext"
         Me.ImageButtonNext.Size = New System.Drawing.Size(198, 22)
@@ -62,7 +62,7 @@ Partial Class WizardOffLineActivation
         Me.TextBoxSerial.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxSerial.TabIndex = 65
         Me.TextBoxSerial.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxSerial.TextColr = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
+        Me.TextBoxSerial.TextColor = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
         '
         'TextBoxInstallationCode
         '
@@ -74,7 +74,7 @@ Partial Class WizardOffLineActivation
         Me.TextBoxInstallationCode.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxInstallationCode.TabIndex = 66
         Me.TextBoxInstallationCode.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxInstallationCode.TextColr = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
+        Me.TextBoxInstallationCode.TextColor = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
         '
         'TextBoxActivationCode
         '
@@ -86,7 +86,7 @@ Partial Class WizardOffLineActivation
         Me.TextBoxActivationCode.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxActivationCode.TabIndex = 67
         Me.TextBoxActivationCode.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxActivationCode.TextColr = System.Drawing.Color.Black
+        Me.TextBoxActivationCode.TextColor = System.Drawing.Color.Black
         '
         'WizardOffLineActivation
         '

@@ -9,11 +9,11 @@ Public Class WizardOffLineActivation
         instance.license.time = HardwareHelper.readTimestamp()
 
         'costruisce il codice di installazione
-        Dim activationCode As String = instance.buildInstalaltionCode()
+        Dim installationCode As String = instance.buildInstalaltionCode()
 
         'visualizza il codice di installazione
         Me.TextBoxInstallationCode.RO = True
-        Me.TextBoxInstallationCode.Serial = activationCode
+        Me.TextBoxInstallationCode.Serial = installationCode
 
 
     End Sub
@@ -30,7 +30,7 @@ Public Class WizardOffLineActivation
     ''' Reached only with an accepted code; an UNLIMITED demo period ends the wizard, anything else
     ''' goes to WizardDemoPeriod.
     ''' </summary>
-    Private Sub ImageButton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImageButtonNext.Click
+    Private Sub ImageButtonNext_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ImageButtonNext.Click
         'effettua l'attivazione offline
 
         instance.offLineActivation()

@@ -35,7 +35,7 @@ Partial Class WizardOfflineDeativate
         Me.ImageButtonClose.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonClose.BackgroundImage = CType(resources.GetObject("ImageButtonClose.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonClose.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonClose.inamgeName = "X"
+        Me.ImageButtonClose.imageName = "X"
         Me.ImageButtonClose.Location = New System.Drawing.Point(536, 11)
         Me.ImageButtonClose.Name = "ImageButtonClose"
         Me.ImageButtonClose.Size = New System.Drawing.Size(30, 30)
@@ -52,7 +52,7 @@ Partial Class WizardOfflineDeativate
         Me.TextBoxSerial.TabIndex = 57
         Me.TextBoxSerial.Tag = ""
         Me.TextBoxSerial.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxSerial.TextColr = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
+        Me.TextBoxSerial.TextColor = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
         '
         'TextBoxInstallationCode
         '
@@ -64,7 +64,7 @@ Partial Class WizardOfflineDeativate
         Me.TextBoxInstallationCode.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxInstallationCode.TabIndex = 58
         Me.TextBoxInstallationCode.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxInstallationCode.TextColr = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
+        Me.TextBoxInstallationCode.TextColor = System.Drawing.Color.FromArgb(CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer), CType(CType(102, Byte), Integer))
         '
         'TextBoxDeactivationCode
         '
@@ -76,14 +76,14 @@ Partial Class WizardOfflineDeativate
         Me.TextBoxDeactivationCode.Size = New System.Drawing.Size(388, 29)
         Me.TextBoxDeactivationCode.TabIndex = 59
         Me.TextBoxDeactivationCode.TbBackColor = System.Drawing.Color.White
-        Me.TextBoxDeactivationCode.TextColr = System.Drawing.Color.Black
+        Me.TextBoxDeactivationCode.TextColor = System.Drawing.Color.Black
         '
         'ImageButtonNext
         '
         Me.ImageButtonNext.BackColor = System.Drawing.Color.Transparent
         Me.ImageButtonNext.BackgroundImage = CType(resources.GetObject("ImageButtonNext.BackgroundImage"), System.Drawing.Image)
         Me.ImageButtonNext.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
-        Me.ImageButtonNext.inamgeName = "P_AVANTI"
+        Me.ImageButtonNext.imageName = "P_AVANTI"
         Me.ImageButtonNext.Location = New System.Drawing.Point(192, 396)
         Me.ImageButtonNext.Name = "ImageButtonNext"
         Me.ImageButtonNext.Size = New System.Drawing.Size(198, 22)

@@ -1,6 +1,6 @@
 Public Class WizardOnlineDeactivate
     Private WithEvents bgw As System.ComponentModel.BackgroundWorker
-    Private activationMessage As ServerReply
+    Private deactivationMessage As ServerReply
     Private WithEvents bgwCheckNet As System.ComponentModel.BackgroundWorker
     Private connectivity As Boolean
     Private WithEvents nof As NoConnectionFound
@@ -12,7 +12,7 @@ Public Class WizardOnlineDeactivate
     Private Sub WizardOnlineDeactivate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         nof = New NoConnectionFound()
         AddHandler nof.Retry, AddressOf testConnection
-        AddHandler nof.DoOffline, AddressOf doOffLineActivation
+        AddHandler nof.DoOffline, AddressOf doOffLineDeactivation
         AddHandler nof.ButtonClose, AddressOf closeForm
         ' The connection check starts as soon as the step loads.
         testConnection(Nothing, Nothing)
@@ -22,7 +22,7 @@ Public Class WizardOnlineDeactivate
     Private Sub closeForm(ByVal sender As Object, ByVal e As EventArgs)
         formMain.Close()
     End Sub
-    Private Sub doOffLineActivation(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub doOffLineDeactivation(ByVal sender As Object, ByVal e As EventArgs)
         Dim wOff As New it.talderel.licensing.WizardOfflineDeativate
 
         Me.OnNextStep(e, wOff)
@@ -47,7 +47,7 @@ Public Class WizardOnlineDeactivate
 
     Private Sub bgwCheckNet_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgwCheckNet.RunWorkerCompleted
         If connectivity Then
-            Me.onlineActivation()
+            Me.onlineDeactivation()
         Else
             ' The overlay covers the whole step, so BringToFront puts it over the spinner.
             Controls.Add(nof)
@@ -59,28 +59,28 @@ Public Class WizardOnlineDeactivate
         testConnection(Nothing, Nothing)
     End Sub
 
-    Private Sub onlineActivation()
+    Private Sub onlineDeactivation()
         bgw = New System.ComponentModel.BackgroundWorker()
         bgw.RunWorkerAsync()
     End Sub
 
     Private Sub bgw_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgw.DoWork
-        activationMessage = LicenseManager.instance.onlineDeactivation
+        deactivationMessage = LicenseManager.instance.onlineDeactivation
     End Sub
 
     Private Sub bgw_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bgw.RunWorkerCompleted
 
         ' With an empty message nothing is shown and the step stays as it is.
-        If activationMessage.action = "rollback" Then
-            If activationMessage.message <> String.Empty Then
+        If deactivationMessage.action = "rollback" Then
+            If deactivationMessage.message <> String.Empty Then
                 Dim messageOK As New WizardMessageError()
-                messageOK.message = activationMessage.message
+                messageOK.message = deactivationMessage.message
                 Me.Controls.Add(messageOK)
                 messageOK.BringToFront()
                 ' Closing the error message returns to the intro step.
                 AddHandler messageOK.ImageButtonClose.Click, AddressOf messageOk_click
             End If
-        ElseIf activationMessage.action = "next" Then
+        ElseIf deactivationMessage.action = "next" Then
             Me.OnNextStep(e, New WizardDeactivationFinidhsSuccess())
         Else
             ' Any action other than "rollback" or "next" shows this message and returns to the
