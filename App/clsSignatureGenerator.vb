@@ -5,7 +5,7 @@
 Public Class clsSignatureGenerator
     Private _startPath As String
     Private _fileXML As String
-    Private _fileDemaged As System.Collections.ArrayList
+    Private _fileDamaged As System.Collections.ArrayList
     Private _folderList As System.Collections.ArrayList
     Private _fileList As System.Collections.ArrayList
     Private _totalSize As Long
@@ -18,20 +18,14 @@ Public Class clsSignatureGenerator
     Public Sub New()
         _startPath = String.Empty
         _fileXML = String.Empty
-        _fileDemaged = New System.Collections.ArrayList
-        _folderList = Nothing
-        _fileList = Nothing
+        _fileDamaged = New System.Collections.ArrayList
         _totalSize = 0
 
         _folderList = New System.Collections.ArrayList
         _fileList = New System.Collections.ArrayList
     End Sub
     Public Sub New(ByVal startPath As String, ByVal fileXML As String)
-        _startPath = String.Empty
-        _fileXML = String.Empty
-        _fileDemaged = New System.Collections.ArrayList
-        _folderList = Nothing
-        _fileList = Nothing
+        _fileDamaged = New System.Collections.ArrayList
         _totalSize = 0
 
         _startPath = startPath
@@ -151,20 +145,20 @@ Public Class clsSignatureGenerator
             Else
                 If Not System.IO.File.Exists(_startPath + fl.path) Then
                     RaiseEvent fileReport(fl.path)
-                    ' _fileDemaged and _totalSize are not reset here, so repeated calls on one
+                    ' _fileDamaged and _totalSize are not reset here, so repeated calls on one
                     ' instance add to the earlier results.
-                    _fileDemaged.Add(New String() {fl.path, fl.hash, fl.size})
+                    _fileDamaged.Add(New String() {fl.path, fl.hash, fl.size})
                     _totalSize += Convert.ToInt32(fl.size)
                 Else
                     If Not hash_from_file(_startPath + fl.path) = fl.hash Then
                         RaiseEvent fileReport(fl.path)
-                        _fileDemaged.Add(New String() {fl.path, fl.hash, fl.size})
+                        _fileDamaged.Add(New String() {fl.path, fl.hash, fl.size})
                         _totalSize += Convert.ToInt32(fl.size)
                     End If
                 End If
             End If
         Next
-        RaiseEvent checkComplete(_fileDemaged, _folderList, _totalSize)
+        RaiseEvent checkComplete(_fileDamaged, _folderList, _totalSize)
     End Sub
 
     ''' <summary>

@@ -72,7 +72,7 @@ Public Class clsWorkflowManager
     Protected Sub New()
         AddHandler mCheck.errore, AddressOf check_errore
         AddHandler mCheck.download_progress, AddressOf down_progress
-        AddHandler mCheck.download_finshed, AddressOf down_finished
+        AddHandler mCheck.download_finished, AddressOf down_finished
         AddHandler mCheck.sign_fileReport, AddressOf sign_report
         AddHandler mCheck.sign_finished, AddressOf sign_finished
         AddHandler mCheck.sign_progress, AddressOf sign_progress

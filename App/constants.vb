@@ -41,7 +41,7 @@ Module constants
 
             Dim rawData As String = String.Empty
             '
-            'Modalit? RESOURCE
+            'Modalità RESOURCE
             '
             Dim eResConf As Object = My.Resources.Resources.ResourceManager.GetObject("conf")
 
@@ -49,7 +49,7 @@ Module constants
                 rawData = eResConf.ToString()
             Else
                 '
-                'Modalit? FILE conf
+                'Modalità FILE conf
                 '
                 Dim xmlFile As String = System.Windows.Forms.Application.ExecutablePath
                 ' Keeps the trailing backslash so "conf" can be appended directly, e.g.

@@ -320,7 +320,7 @@ Public Class frmPrincipale
             .Visible = True
             ' abilita / disabilita i diversi tasti di comando
             cmdNext.Enabled = .enable_nextButton
-            cmdPrevious.Enabled = .enable_previuosButton
+            cmdPrevious.Enabled = .enable_previousButton
             cmdUndo.Enabled = .enable_undoButton
         End With
         '

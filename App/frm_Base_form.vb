@@ -4,7 +4,7 @@
 ''' </summary>
 Public Class frm_Base_form
     Private _enable_nextButton As Boolean = True
-    Private _enable_previuosButton As Boolean = True
+    Private _enable_previousButton As Boolean = True
     Private _enable_undoButton As Boolean = True
 
     Private _bInit As Boolean = False
@@ -23,12 +23,12 @@ Public Class frm_Base_form
         End Set
     End Property
 
-    Public Property enable_previuosButton() As Boolean
+    Public Property enable_previousButton() As Boolean
         Get
-            Return _enable_previuosButton
+            Return _enable_previousButton
         End Get
         Set(value As Boolean)
-            _enable_previuosButton = value
+            _enable_previousButton = value
             If Not Me.Parent Is Nothing AndAlso TypeOf Me.Parent Is frmPrincipale Then
                 DirectCast(Me.Parent, frmPrincipale).cmdPrevious.Enabled = value
             End If

@@ -25,7 +25,7 @@ Public Class frm_checkversion_screen
         Select Case type
             Case clsWorkflowManager.eEventType.START_GENERIC_PROGRESS
                 Me.enable_nextButton = False
-                Me.enable_previuosButton = False
+                Me.enable_previousButton = False
 
                 _tmr.Interval = 100
                 _tmr.Start()
@@ -37,11 +37,11 @@ Public Class frm_checkversion_screen
 
     ''' <summary>
     ''' Adds 10 every 100 ms with a cap at 100, so the bar fills in about a second and stays full
-    ''' until EndProcessing sets it to 0.
+    ''' until END_GENERIC_PROGRESS sets it to 0.
     ''' </summary>
     Private Sub timer_elapsed(ByVal sender As Object, ByVal e As EventArgs)
         Me.tmrUpdate()
-        ' Restarted only while no EndProcessing has stopped it in the meantime.
+        ' Restarted only while no END_GENERIC_PROGRESS has stopped it in the meantime.
         If _tmr.Enabled Then
             _tmr.Interval = 100
             _tmr.Start()

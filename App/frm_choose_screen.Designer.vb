@@ -84,7 +84,7 @@ Partial Class frm_choose_screen
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(759, 290)
         Me.Controls.Add(Me.GroupBox1)
-        Me.enable_previuosButton = False
+        Me.enable_previousButton = False
         Me.Margin = New System.Windows.Forms.Padding(4, 2, 4, 2)
         Me.Name = "frm_choose_screen"
         Me.Text = "frm_choose_screen"

@@ -50,7 +50,7 @@ Partial Class frm_end_screen
         Me.Controls.Add(Me.PictureBox1)
         Me.Controls.Add(Me.lblText)
         Me.enable_nextButton = False
-        Me.enable_previuosButton = False
+        Me.enable_previousButton = False
         Me.Margin = New System.Windows.Forms.Padding(4, 2, 4, 2)
         Me.Name = "frm_end_screen"
         Me.Text = "frm_end_screen"

@@ -186,7 +186,7 @@ Partial Class frm_license_screen
         Me.Controls.Add(Me.TableLayoutPanel1)
         Me.Controls.Add(Me.RichTextBox1)
         Me.enable_nextButton = False
-        Me.enable_previuosButton = False
+        Me.enable_previousButton = False
         Me.Name = "frm_license_screen"
         Me.Text = ""
         Me.TableLayoutPanel1.ResumeLayout(False)

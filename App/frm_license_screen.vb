@@ -1,4 +1,4 @@
-Imports LicenseManager
+Imports it.talderel.licensing.LicenseManager
 Imports System.ComponentModel
 Imports System.Threading
 

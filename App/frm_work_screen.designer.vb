@@ -106,7 +106,7 @@ Partial Class frm_work_screen
         Me.Controls.Add(Me.MyListView1)
         Me.Controls.Add(Me.MyProgressBar1)
         Me.enable_nextButton = False
-        Me.enable_previuosButton = False
+        Me.enable_previousButton = False
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.Name = "frm_work_screen"

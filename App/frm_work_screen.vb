@@ -95,7 +95,7 @@ Public Class frm_work_screen
 
                 ' Rows are added in batches: the test is greater than BUFFER_SIZE, so the list is
                 ' filled on the 11th buffered item. Rows left over are added on
-                ' EVT_feedback_completed.
+                ' SIGN_FINISHED.
                 If _lbuffer.Count > BUFFER_SIZE Then
                     '****add items from buffer****
                     Me.MyListView1.BeginUpdate()
@@ -243,11 +243,11 @@ Public Class frm_work_screen
                 ' lbl_fase_2_size also matches this prefix, so it is always set back to regular
                 ' text.
                 If lbl.Name.StartsWith("lbl_fase_") Then
-                    Dim f As Font = DirectCast(lbl, Label).Font
-                    If String.Compare(DirectCast(lbl, Label).Name, "lbl_fase_" + i.ToString) = 0 Then
-                        DirectCast(lbl, Label).Font = New Font(f.FontFamily, f.Size, FontStyle.Bold, f.Unit)
+                    Dim f As Font = lbl.Font
+                    If String.Compare(lbl.Name, "lbl_fase_" + i.ToString) = 0 Then
+                        lbl.Font = New Font(f.FontFamily, f.Size, FontStyle.Bold, f.Unit)
                     Else
-                        DirectCast(lbl, Label).Font = New Font(f.FontFamily, f.Size, FontStyle.Regular, f.Unit)
+                        lbl.Font = New Font(f.FontFamily, f.Size, FontStyle.Regular, f.Unit)
                     End If
                 End If
             Next
@@ -255,8 +255,8 @@ Public Class frm_work_screen
         Else
             For Each lbl As Control In Controls
                 If lbl.Name.StartsWith("lbl_fase_") Then
-                    Dim f As Font = DirectCast(lbl, Label).Font
-                    DirectCast(lbl, Label).Font = New Font(f.FontFamily, f.Size, FontStyle.Regular, f.Unit)
+                    Dim f As Font = lbl.Font
+                    lbl.Font = New Font(f.FontFamily, f.Size, FontStyle.Regular, f.Unit)
                 End If
             Next
             _fase = i

@@ -14,7 +14,7 @@ Module mCheck
 
     Public Event errore(ByVal serrore As String)
     Public Event download_progress(ByVal value As Integer)
-    Public Event download_finshed()
+    Public Event download_finished()
     Public Event sign_fileReport(ByVal file As String)
     Public Event sign_finished(ByVal failedFileList As ArrayList, ByVal folderList As ArrayList, ByVal totalSize As Long)
     Public Event sign_progress(ByVal value As Integer)
@@ -254,7 +254,7 @@ Module mCheck
         Dim rel As String = lFile(downloadedcount)(0)
         If Not download(constants.STARTURL & verPath & "/" & constants.PRODOTTO & "/" & rel.Replace("\", "/"), IO.Path.Combine(workFolder, "files", rel), rel) Then Exit Sub
         _doneSize = downloadedSize
-        RaiseEvent download_finshed()
+        RaiseEvent download_finished()
         downloadedcount += 1
     End Sub
 
@@ -301,7 +301,7 @@ Module mCheck
             RaiseEvent errore("Impossibile installare " & rel & ": " & ex.Message)
             Exit Sub
         End Try
-        RaiseEvent download_finshed()
+        RaiseEvent download_finished()
         downloadedcount += 1
     End Sub
 

@@ -2,7 +2,7 @@ Imports eEventType = clsWorkflowManager.eEventType
 Imports eResponse = clsWorkflowManager.eResponse
 
 ''' <summary>
-''' The App's jobs, run through clsWorkflowManager as frmPrincipale drives it, against the stand-in
+''' The App's operations, run through clsWorkflowManager as frmPrincipale drives it, against the stand-in
 ''' update server.
 ''' </summary>
 Public Class WorkflowTests
