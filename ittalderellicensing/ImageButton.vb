@@ -49,13 +49,13 @@ Public Class ImageButton
     ''' a resource must exist for every other name that can be built.
     ''' </summary>
     Private Sub loadBitmap()
-        Dim ImageName As String
-        ImageName = _imageName & _status
-        If ImageName = "" Then
+        Dim resourceName As String
+        resourceName = _imageName & _status
+        If resourceName = "" Then
             Exit Sub
         End If
         Dim previous As Bitmap = bmp
-        bmp = My.Resources.ResourceManager.GetObject(ImageName)
+        bmp = My.Resources.ResourceManager.GetObject(resourceName)
         Me.Width = bmp.Width
         Me.Height = bmp.Height
         Me.BackgroundImage = bmp
